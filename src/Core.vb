@@ -23,6 +23,15 @@ Module Core
     Public PingCounter As Integer = 0, PingStatus As Boolean = False, PongCounter As Integer = 0
     Public DisableConnectConfig As Boolean = False
     Public Traffic As Double = 0.0, AlwaysInAutorun As Boolean = False
+    Public Srv As New BillingClient
+
+    Public Function ErrCodes(ByVal Code As Integer) As String
+        Select Case Code
+            Case 1 : Return "Неверный логин или пароль!"
+            Case 2 : Return "Нет данных от сервера биллинга!"
+            Case Else : Return "Ошибка сервера биллинга № " & Code
+        End Select
+    End Function
 
     Public Sub SaveCFG(Optional ByVal DefFrmPos As Boolean = False)
         On Error Resume Next
