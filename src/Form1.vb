@@ -46,9 +46,9 @@ Public Class Form1
     ' Also called from the polling thread, whose own Form1 hands the call to the window on screen.
     Public Sub ConfigBTN_MouseUp(sender As Object, e As MouseEventArgs) Handles ConfigBTN.MouseUp
         If e.Button <> MouseButtons.Left Then Return
-        Dim Shown As Form = Application.OpenForms("Form1")
-        If Shown IsNot Nothing AndAlso Shown IsNot Me Then
-            Shown.Invoke(New MouseEventHandler(AddressOf CType(Shown, Form1).ConfigBTN_MouseUp), sender, e)
+        Dim OnScreen As Form = Application.OpenForms("Form1")
+        If OnScreen IsNot Nothing AndAlso OnScreen IsNot Me Then
+            OnScreen.Invoke(New MouseEventHandler(AddressOf CType(OnScreen, Form1).ConfigBTN_MouseUp), sender, e)
             Return
         End If
         SrvIP = InputBox("Адрес сервера:", "Настройки", SrvIP)

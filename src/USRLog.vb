@@ -8,9 +8,9 @@ Public Class USRLog
             Dim Fields() As String = Split(Row, "||")
             ReDim Preserve Fields(2)
             Dim Item As ListViewItem = ListView1.Items.Add(New ListViewItem(New String() {Fields(0), "", Fields(1), Fields(2)}))
-            Dim Resolver As New HostResolver(Fields(0))
-            Item.Tag = New Threading.Thread(AddressOf Resolver.DoResolve)
-            Item.Tag.IsBackground = True : Item.Tag.Start()
+            Dim Resolver As New HostResolver(Fields(0)), Resolving As New Threading.Thread(AddressOf Resolver.DoResolve)
+            Resolving.IsBackground = True : Resolving.Start()
+            Item.Tag = Resolving
         Next
     End Sub
 

@@ -105,12 +105,12 @@ Public Class JobTests
 
     <Fact> Sub J06_ERRfrm_ShowsABlockAndTheDirectorsDatesForFiveSeconds()
         Logon("-3||1||2048||")
-        Dim Red As Form = OpenForm("ERRfrm")
-        Assert.Equal("Доступ запрещён!", OnUI(Function() Red.Controls(0).Controls(0).Text))
+        Dim Red As TI_speed_Agent.ERRfrm = OpenForm("ERRfrm")
+        Assert.Equal("Доступ запрещён!", OnUI(Function() Red.Label1.Text))
         WaitFor(Function() Not OnUI(Function() Red.Visible), 7)
         Call New TI_speed_Agent.TCP_Thread().ExecCommand("DATES=01.12.2026||31.12.2026")
         OpenForm("ERRfrm")
-        Assert.Equal("01.12.2026 - 31.12.2026", OnUI(Function() Red.Controls(0).Controls(0).Text))
+        Assert.Equal("01.12.2026 - 31.12.2026", OnUI(Function() Red.Label1.Text))
         WaitFor(Function() TCP_Actions = "" And Not OnUI(Function() Red.Visible), 7)
     End Sub
 
