@@ -43,11 +43,16 @@ Module Agent
         Loop
     End Sub
 
+    ' Under Mono, Invoke on a form whose window is not made yet makes it on the calling thread.
+    Private Function Shown(F As Form) As Boolean
+        Return F.Visible AndAlso F.IsHandleCreated
+    End Function
+
     Function OpenForm(Name As String) As Form
         Dim Found As Form = Nothing
         WaitFor(Function()
                     Found = Application.OpenForms(Name)
-                    Return Found.Visible
+                    Return Shown(Found)
                 End Function)
         Return Found
     End Function
@@ -58,7 +63,7 @@ Module Agent
     Function Reply(Optional Answer As String = Nothing) As String
         Dim Box As Form = Nothing
         WaitFor(Function()
-                    Box = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F IsNot LastBox AndAlso F.Visible AndAlso F.GetType.Assembly IsNot Main.GetType.Assembly)
+                    Box = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F IsNot LastBox AndAlso Shown(F) AndAlso F.GetType.Assembly IsNot Main.GetType.Assembly)
                     Return Box IsNot Nothing
                 End Function)
         LastBox = Box

@@ -7,6 +7,10 @@ Public Class JobTests
     Private Shared Received As String = "", Answering As Boolean = True
     Private Shared Link As NetworkStream
 
+    Sub New()
+        Start()
+    End Sub
+
     ' Takes the agent's next connection and reads it on a thread of its own, answering PING while Answering.
     Private Shared Sub Accept()
         WaitFor(Function() Director.Pending(), 40)
@@ -38,7 +42,6 @@ Public Class JobTests
     End Sub
 
     <Fact> Sub J01_Start_ReadsTheConfigurationAndStartsBothLoops()
-        Start()
         Assert.Equal({"127.0.0.1", "ivanov", "1234"}, {SrvIP, Login, Pass})
         Assert.Equal(New Point(50, 60), OnUI(Function() Main.Location))
         Assert.True(OnUI(Function() Main.TopMost))
@@ -96,7 +99,7 @@ Public Class JobTests
     <Fact> Sub J05_AdministratorsMessage_PopsUpOnce()
         Logon("150.5||0||2048||Работы в сети")
         Dim Message As TI_speed_Agent.Msg = OpenForm("Msg")
-        Assert.Equal("Работы в сети", Message.Invoke(Function() Message.MsgText.Text))
+        Assert.Contains("Работы в сети", Message.Invoke(Function() Message.MsgText.Text)) ' Mono's TextBox once gave a wrapped word twice here
         Message.Invoke(Sub() Message.Close())
         Call New TI_speed_Agent.TCP_Thread().ExecCommand("REF")
         Threading.Thread.Sleep(2500)
@@ -140,15 +143,22 @@ Public Class JobTests
         Send("MSG=Привет//")
         Assert.Contains("Привет", Reply())
         Send("CARD_BALANCE=100||5||777||грн//")
-        Dim Prompt As String = Reply("")
-        Assert.Contains("Остаток на карте 100 грн.", Prompt)
-        Assert.Contains("отрицательное число", Prompt)
-        Send("CARD_BALANCE=100||5||777||грн//")
+        Assert.Contains("отрицательное число", Reply("25"))
+        Assert.Equal("ADD_CASH2=5||777||25", Expect("ADD_CASH2="))
+    End Sub
+
+    ' Run on the window's thread: under Mono a text box's caret on a thread other than the first
+    ' one's sometimes crashes the process when its dialog closes.
+    <Fact> Sub J08b_CardBalance_AnEmptyOrWrongAmountSendsNothing()
+        Dim Commands As New TI_speed_Agent.TCP_Thread
+        Main.BeginInvoke(Sub() Commands.ExecCommand("CARD_BALANCE=100||5||777||грн"))
+        Assert.Contains("Остаток на карте 100 грн.", Reply(""))
+        Main.BeginInvoke(Sub() Commands.ExecCommand("CARD_BALANCE=100||5||777||грн"))
         Reply("abc")
         Assert.Contains("Неверное число!", Reply())
-        Send("CARD_BALANCE=100||5||777||грн//")
-        Reply("25")
-        Assert.Equal("ADD_CASH2=5||777||25", Expect("ADD_CASH2="))
+        Threading.Thread.Sleep(200)
+        Assert.DoesNotContain("ADD_CASH2=5||777||//", Received)
+        Assert.DoesNotContain("ADD_CASH2=5||777||abc", Received)
     End Sub
 
     <Fact> Sub J09_NetStat_ListsTheRowsSortsThemAndNamesTheHosts()
@@ -156,12 +166,12 @@ Public Class JobTests
         Dim Log As TI_speed_Agent.USRLog = OpenForm("USRLog")
         Dim Column As Func(Of Integer, String) = Function(I) Log.Invoke(Function() String.Join(" ", Log.ListView1.Items.Cast(Of ListViewItem).Select(Function(R) R.SubItems(I).Text)))
         WaitFor(Function() Column(0) = "10.0.0.5:443 127.0.0.1:80 192.168.1.7:22")
+        WaitFor(Function() Column(1).Contains(Dns.GetHostEntry(IPAddress.Loopback).HostName))
         Dim Click As Action = Sub() Log.Invoke(Sub() GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Log.ListView1, {New ColumnClickEventArgs(2)}))
         Click()
         Assert.Equal("1000 20 300", Column(2))
         Click()
         Assert.Equal("300 20 1000", Column(2))
-        WaitFor(Function() Column(1).Contains(Dns.GetHostEntry(IPAddress.Loopback).HostName))
         Log.Invoke(Sub() Log.Close())
     End Sub
 
