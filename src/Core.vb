@@ -1,4 +1,5 @@
 Imports System.Net.Sockets
+Imports System.Security.Cryptography
 
 Module Core
     Public GoConnect As Boolean, ConState As Boolean
@@ -39,7 +40,7 @@ Module Core
         Dim FormPosX As Integer = -32000, FormPosY As Integer = -32000, FrmVis As Boolean = True
         FormPosX = Form1.Left : FormPosY = Form1.Top : FrmVis = Form1.Visible
         If DefFrmPos Then FormPosX = My.Computer.Screen.WorkingArea.Width - 200 - 5 : FormPosY = My.Computer.Screen.WorkingArea.Height - 100 - 5
-        PrintLine(1, SrvIP & "||" & Login & "||" & Pass & "||" & CStr(FormPosX) & "||" & CStr(FormPosY) & "||" & CStr(FRMsTopMost) & "||" & CStr(FrmVis) & "||")
+        PrintLine(1, SrvIP & "||" & Login & "||" & Convert.ToBase64String(ProtectedData.Protect(Text.Encoding.UTF8.GetBytes(Pass), Nothing, DataProtectionScope.CurrentUser)) & "||" & CStr(FormPosX) & "||" & CStr(FormPosY) & "||" & CStr(FRMsTopMost) & "||" & CStr(FrmVis) & "||")
         FileClose(1)
     End Sub
     Public Sub ReadCFG()
@@ -50,6 +51,7 @@ Module Core
         FileClose(1)
         CoNFz = Split(Strrr, "||")
         If DisableConnectConfig = False Then SrvIP = CoNFz(0) : Login = CoNFz(1) : Pass = CoNFz(2)
+        If DisableConnectConfig = False Then Pass = Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(CoNFz(2)), Nothing, DataProtectionScope.CurrentUser))
         If CInt(CoNFz(3)) > -100 Then Form1.Left = CoNFz(3) : Form1.Top = CoNFz(4)
         FRMsTopMost = CoNFz(5) : FrmVisible = CoNFz(6)
     End Sub

@@ -34,7 +34,7 @@ Public Class HostResolver
                 Thread.CurrentThread.Name = Err.Description
             End If
         Else
-            Thread.CurrentThread.Name = IP.HostName
+            If IP.HostName <> "" Then Thread.CurrentThread.Name = IP.HostName
             If IP.HostName = "" Then Thread.CurrentThread.Name = "Нет соответствий"
         End If
 

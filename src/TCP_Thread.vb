@@ -21,6 +21,7 @@ Public Class TCP_Thread
                     ConToIP = TIsD_IP ' alt IP
                 End If
 
+                serv.Close()
                 Err.Description = ""
                 serv = New TcpClient
                 serv.Connect(New System.Net.IPEndPoint(System.Net.IPAddress.Parse(ConToIP), 2477))
@@ -37,8 +38,8 @@ Public Class TCP_Thread
                     For Each el As String In FinalSplit
                         ExecCommand(el)
                     Next
+                    TCP_Stack_Input = ""
                 End If
-                TCP_Stack_Input = ""
             End If
             If ResetConnection Then
                 ResetConnection = False
@@ -108,7 +109,7 @@ Public Class TCP_Thread
             Case "NET_STAT"
                 NetStatText = CommandValue
                 Dim t As New Thread(AddressOf showNetStatFrame)
-                t.Start()
+                t.Start(NetStatText)
                 Thread.Sleep(111)
                 NetStatText = ""
                 Exit Function
@@ -123,8 +124,8 @@ Public Class TCP_Thread
         End Select
     End Function
 
-    Sub showNetStatFrame()
-        USRLog.Tag = NetStatText
+    Sub showNetStatFrame(ByVal StatText As Object)
+        USRLog.Tag = StatText
         USRLog.ShowDialog()
     End Sub
 
