@@ -46,14 +46,14 @@ Module Core
     Public Sub ReadCFG()
         On Error Resume Next
         FileOpen(1, ConfPath & "TIagent.conf", OpenMode.Binary)
-        Dim Strrr As String = New String(vbNullChar, CInt(LOF(1))), CoNFz() As String
-        FileGet(1, Strrr)
+        Dim ConfText As String = New String(vbNullChar, CInt(LOF(1))), ConfFields() As String
+        FileGet(1, ConfText)
         FileClose(1)
-        CoNFz = Split(Strrr, "||")
-        If DisableConnectConfig = False Then SrvIP = CoNFz(0) : Login = CoNFz(1) : Pass = CoNFz(2)
-        If DisableConnectConfig = False Then Pass = Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(CoNFz(2)), Nothing, DataProtectionScope.CurrentUser))
-        If CInt(CoNFz(3)) > -100 Then Form1.Left = CoNFz(3) : Form1.Top = CoNFz(4)
-        FRMsTopMost = CoNFz(5) : FrmVisible = CoNFz(6)
+        ConfFields = Split(ConfText, "||")
+        If DisableConnectConfig = False Then SrvIP = ConfFields(0) : Login = ConfFields(1) : Pass = ConfFields(2)
+        If DisableConnectConfig = False Then Pass = Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(ConfFields(2)), Nothing, DataProtectionScope.CurrentUser))
+        If CInt(ConfFields(3)) > -100 Then Form1.Left = ConfFields(3) : Form1.Top = ConfFields(4)
+        FRMsTopMost = ConfFields(5) : FrmVisible = ConfFields(6)
     End Sub
     Function CreateShortcut(ByVal FolderPath As String, ByVal EXE_Path As String, ByVal WorkingDir As String, ByVal LinkName As String, ByVal Arguments As String) As Boolean
         Try
