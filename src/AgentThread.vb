@@ -22,11 +22,9 @@ Public Class AgentThread
                 Traffic = Srv.BillTraffic0()
                 If Srv.GetMessagePopup(MsgTXT, StartMsg, StopMsg) = True Then
                     MsgDate = StartMsg
-                    Dim Th As System.Threading.ThreadStart
                     ' ShowDialog blocks, so the message gets its own thread to keep polling
                     ' running.
-                    Th = New Threading.ThreadStart(AddressOf ShowMessage)
-                    Dim SThread As New Threading.Thread(Th)
+                    Dim SThread As New Threading.Thread(AddressOf ShowMessage)
                     SThread.Start()
                 Else
                     MsgTXT = ""

@@ -10,10 +10,10 @@ Public Class Msg
     End Sub
 
     Private Sub Msg_Activated(sender As Object, e As EventArgs) Handles Me.Activated
-        Dim holdTM As Boolean = Me.TopMost : Me.TopMost = holdTM
+        Me.TopMost = Me.TopMost
     End Sub
 
     Private Sub Msg_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        AppActivate("Сообщение") : Dim holdTM As Boolean = Me.TopMost : Me.TopMost = holdTM
+        AppActivate("Сообщение") : Me.TopMost = Me.TopMost
     End Sub
 End Class

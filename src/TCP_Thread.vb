@@ -45,7 +45,6 @@ Public Class TCP_Thread
                 ResetConnection = False
                 serv.Close()
                 serv = Nothing
-                Dim pControl As NetworkStream = Nothing
             Else
                 ConState = serv.Connected
                 If ResetCost < 1111 Then ResetCost += 1
