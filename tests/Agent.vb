@@ -31,6 +31,12 @@ Module Agent
         Return Main.Invoke(F)
     End Function
 
+    ' SaveCFG runs on the window's thread, so the file is read there: under Mono, a read at the
+    ' moment SaveCFG opens it makes that save fail.
+    Function Conf() As String
+        Return OnUI(Function() IO.File.ReadAllText(ConfPath & "TIagent.conf"))
+    End Function
+
     Sub WaitFor(Condition As Func(Of Boolean), Optional Seconds As Integer = 10)
         Dim Deadline As Date = Now.AddSeconds(Seconds)
         Do

@@ -51,8 +51,8 @@ Public Class JobTests
     <Fact> Sub J02_Settings_AreAskedForSavedAndReadBack()
         Main.BeginInvoke(Sub() Main.ConfigBTN_MouseUp(Main.ConfigBTN, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
         Reply("127.0.0.1") : Reply("petrov") : Reply("4321")
-        WaitFor(Function() IO.File.ReadAllText(ConfPath & "TIagent.conf") Like "127.0.0.1||petrov||*||50||60||True||*")
-        Assert.DoesNotContain("||4321||", IO.File.ReadAllText(ConfPath & "TIagent.conf"))
+        WaitFor(Function() Conf() Like "127.0.0.1||petrov||*||50||60||True||*")
+        Assert.DoesNotContain("||4321||", Conf())
         Login = "" : Pass = ""
         ReadCFG()
         Assert.Equal({"petrov", "4321"}, {Login, Pass})
@@ -63,7 +63,7 @@ Public Class JobTests
         GoConnect = True
         Assert.Contains("Адрес сервера", Reply("127.0.0.1"))
         Reply("ivanov") : Reply("1234")
-        WaitFor(Function() IO.File.ReadAllText(ConfPath & "TIagent.conf") Like "127.0.0.1||ivanov||*||50||60||*")
+        WaitFor(Function() Conf() Like "127.0.0.1||ivanov||*||50||60||*")
         Assert.Equal(0, State)
     End Sub
 
